@@ -42,6 +42,7 @@ Public Class Home
     End Sub
 
     Private Sub btnTwit_Pic(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTwitPic.Click
+        Dim LoginResult As DialogResult
 
         If Username = Nothing Or UserPassword = Nothing Then
             Userinput = True
@@ -52,7 +53,8 @@ Public Class Home
 
             MsgBox("To upload pictures via TwitPic, you will be required to login with username and password. Please note uploading pictures could take upto 90 seconds, please be patient..", MsgBoxStyle.Information, "TwitPic Login")
 
-            If LoginForm1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            LoginResult = LoginForm1.ShowDialog
+            If LoginResult = Windows.Forms.DialogResult.OK Then
 
                 Username = LoginForm1.UsernameTextBox.Text
                 UserPassword = LoginForm1.PasswordTextBox.Text
@@ -71,7 +73,7 @@ Public Class Home
         End If
 
 
-        If LoginForm1.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+        If LoginResult = Windows.Forms.DialogResult.Cancel Then
             Username = Nothing
             UserPassword = Nothing
 
@@ -207,7 +209,7 @@ Public Class Home
             Dim Body_Start As String = [String].[Format]("--{0}", Boundary)
             Dim Body_End As String = [String].[Format]("--{0}--", Boundary)
 
-            Dim req As HttpWebRequest = HttpWebRequest.Create("https://twitpic.com/api/uploadAndPost")
+            Dim req As HttpWebRequest = HttpWebRequest.Create(ConfigurationManager.AppSettings("TwitPicUploadUrl"))
 
             With req
 

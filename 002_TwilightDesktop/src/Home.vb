@@ -85,7 +85,7 @@ Public Class Home
         Try
             Twitter = New TwitterVB2.TwitterAPI
             Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
-            For Each tweet In Twitter.UserTimeline()
+            For Each tweet In Twitter.UserTimeline(txtFind.Text)
                 txtTweets.AppendText(tweet.User.ScreenName & "-- " & tweet.Text & "<Posted at>: " & tweet.CreatedAt & ControlChars.CrLf & ControlChars.CrLf)
             Next
         Catch
@@ -155,7 +155,7 @@ Public Class Home
             Dim Boundary = Guid.NewGuid().ToString() ' Generate Boundary
             Dim BoundaryStart = String.Format("--{0}", Boundary)
             Dim BoundaryEnd = String.Format("--{0}--", Boundary)
-            Dim WebRequest = CType(Net.HttpWebRequest.Create("https://twitpic.com/api/uploadAndPost"), Net.HttpWebRequest)
+            Dim WebRequest = CType(Net.HttpWebRequest.Create(ConfigurationManager.AppSettings("TwitPicUploadUrl")), Net.HttpWebRequest)
 
             With WebRequest
                 .PreAuthenticate = True
