@@ -43,10 +43,10 @@ Public Class Driver
     End Function
 
     ''' <summary>
-    ''' Clicks a button and answers each modal dialog that opens meanwhile with the next of Answers
-    ''' (a dialog left without one is closed). Returns the captions of the dialogs, in order.
+    ''' Runs Job and answers each modal dialog that opens meanwhile with the next of Answers; a dialog
+    ''' whose answer is Nothing, or that has none, is closed. Returns the dialogs' captions, in order.
     ''' </summary>
-    Public Function Click(ByVal FormName As String, ByVal Button As String, ByVal ParamArray Answers As Action(Of Form)()) As List(Of String)
+    Public Function Dialogs(ByVal Job As Action, ByVal ParamArray Answers As Action(Of Form)()) As List(Of String)
         Dim Captions As New List(Of String)
         Dim Answered As Form = Nothing
         Dim Timer As New Timer With {.Interval = 50}
@@ -55,13 +55,17 @@ Public Class Driver
                                    For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.Modal AndAlso F.Visible AndAlso F IsNot Answered).ToList()
                                        Answered = Dialog
                                        Captions.Add(Dialog.Text)
-                                       If Captions.Count <= Answers.Length Then Answers(Captions.Count - 1)(Dialog) Else Dialog.Close()
+                                       If Captions.Count <= Answers.Length AndAlso Answers(Captions.Count - 1) IsNot Nothing Then Answers(Captions.Count - 1)(Dialog) Else Dialog.Close()
                                    Next
                                End Sub
         Timer.Start()
-        CType(Control(FormName, Button), Button).PerformClick()
+        Job()
         Timer.Dispose()
         Return Captions
+    End Function
+
+    Public Function Click(ByVal FormName As String, ByVal Button As String, ByVal ParamArray Answers As Action(Of Form)()) As List(Of String)
+        Return Dialogs(Sub() CType(Control(FormName, Button), Button).PerformClick(), Answers)
     End Function
 
     ''' <summary>
