@@ -17,6 +17,17 @@ Public Class Jobs
                             End Sub)
     End Sub
 
+    Shared Function ShownMessages(ByVal Program As String, ByVal Account As String) As String
+        Dim Shown As String = Nothing
+        Driver.Run(Program, Sub(Run)
+                                Run.SignIn(Account)
+                                Run.Click("Home", "btnMessages")
+                                Run.Click("Messages", "btnRecieveMessage")
+                                Shown = Run.Control("Messages", "txtMessages").Text
+                            End Sub)
+        Return Shown
+    End Function
+
     Shared Function NewPicture(ByVal Extension As String) As String
         Dim Path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & Extension)
         Using Picture As New Drawing.Bitmap(3, 2)
@@ -93,12 +104,7 @@ Public Class Jobs
                                 Run.Control("Messages", "txtSendMessage").Text = Message
                                 Assert.Empty(Run.Click("Messages", "btnSendMessage"))
                             End Sub)
-        Driver.Run(Program, Sub(Run)
-                                Run.SignIn("bob")
-                                Run.Click("Home", "btnMessages")
-                                Run.Click("Messages", "btnRecieveMessage")
-                                Assert.Contains("alice " & Message, Run.Control("Messages", "txtMessages").Text)
-                            End Sub)
+        Assert.Contains("alice " & Message, ShownMessages(Program, "bob"))
     End Sub
 
     <Theory, InlineData("WindowsApplication1"), InlineData("TwilightDesktop")>
@@ -110,12 +116,7 @@ Public Class Jobs
                                 Run.Control("Messages", "txtSendMessage").Text = Message
                                 Assert.Equal({"Warning Message"}, Run.Click("Messages", "btnSendMessage"))
                             End Sub)
-        Driver.Run(Program, Sub(Run)
-                                Run.SignIn("alice")
-                                Run.Click("Home", "btnMessages")
-                                Run.Click("Messages", "btnRecieveMessage")
-                                Assert.DoesNotContain(Message, Run.Control("Messages", "txtMessages").Text)
-                            End Sub)
+        Assert.DoesNotContain(Message, ShownMessages(Program, "bob"))
     End Sub
 
     <Theory, InlineData("WindowsApplication1"), InlineData("TwilightDesktop")>
