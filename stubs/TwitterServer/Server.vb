@@ -50,7 +50,9 @@ Module Server
     End Sub
 
     Sub Handle(ByVal Request As HttpListenerRequest, ByVal Response As HttpListenerResponse)
-        Dim Body = New BinaryReader(Request.InputStream).ReadBytes(CInt(Request.ContentLength64))
+        Dim Reader As New MemoryStream
+        Request.InputStream.CopyTo(Reader)
+        Dim Body = Reader.ToArray()
         Dim Site = "http://" & Request.Url.Authority & "/"
         Dim Path = Request.Url.AbsolutePath
         If Path = "/twitpic/upload" Then Upload(Response, Site, Request.ContentType, Latin1.GetString(Body)) : Return
@@ -145,11 +147,12 @@ Module Server
             Return
         End If
         Pictures.Add(Latin1.GetBytes(Parts("media")))
-        Dim MediaUrl = Site & "twitpic/" & (Pictures.Count - 1)
+        Dim Id = Pictures.Count - 1
+        Dim MediaUrl = Site & "twitpic/" & Id
         Dim Message As String = Nothing
         Parts.TryGetValue("message", Message)
         Statuses.Add(New Post With {.Author = Account.Name, .Text = (Message & " " & MediaUrl).Trim()})
-        Reply(Response, 200, <rsp status="ok"><mediaid><%= Pictures.Count - 1 %></mediaid><mediaurl><%= MediaUrl %></mediaurl></rsp>.ToString())
+        Reply(Response, 200, <rsp status="ok"><mediaid><%= Id %></mediaid><mediaurl><%= MediaUrl %></mediaurl></rsp>.ToString())
     End Sub
 
     Function Timeline(ByVal Posts As IEnumerable(Of Post)) As String
