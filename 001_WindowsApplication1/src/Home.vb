@@ -62,9 +62,11 @@ Public Class Home
                 If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                     PicLocation = OpenFileDialog1.FileName
                     PicMessage = txtTwitPic.Text
-                    TwitPicUpload(PicLocation, txtTwitPic.Text, Username, UserPassword)
+                    If TwitPicUpload(PicLocation, txtTwitPic.Text, Username, UserPassword) <> String.Empty Then
 
-                    MsgBox("Process Completed/Finished", MsgBoxStyle.Information, "TwitPic Upload")
+                        MsgBox("Process Completed/Finished", MsgBoxStyle.Information, "TwitPic Upload")
+
+                    End If
 
                 End If
 
@@ -104,15 +106,22 @@ Public Class Home
 
     Private Sub btnShowTweets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowTweets.Click
 
+        Try
 
-        Twitter = New TwitterAPI
+            Twitter = New TwitterAPI
 
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
 
-        For Each Tweet As TwitterStatus In Twitter.HomeTimeline()
+            txtTweets.Clear()
+            For Each Tweet As TwitterStatus In Twitter.HomeTimeline()
 
-            txtTweets.AppendText(Tweet.User.ScreenName & " " & Tweet.Text & "                ")
-        Next
+                txtTweets.AppendText(Tweet.User.ScreenName & " " & Tweet.Text & "                ")
+            Next
+        Catch
+
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation, "Refresh Tweets")
+
+        End Try
 
     End Sub
 
@@ -320,7 +329,8 @@ Public Class Home
     End Function
 
     Private Sub txtTweets_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles txtTweets.LinkClicked
-        Process.Start(e.LinkText)
+        Dim Link As Uri = New UriBuilder(e.LinkText).Uri
+        If Link.Scheme = Uri.UriSchemeHttp Or Link.Scheme = Uri.UriSchemeHttps Then Process.Start(Link.AbsoluteUri)
 
     End Sub
 End Class

@@ -12,24 +12,33 @@ Public Class Messages
     Private TwitterFriends As String
 
     Private Sub Messages_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Twitter = New TwitterAPI()
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+        Try
+            Twitter = New TwitterAPI()
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
 
-        ' Load runs once per instance, so a form hidden and shown again keeps this follower list.
-        For Each dm As TwitterUser In Twitter.Followers()
-            ComboBox1.Items.Add(dm.ScreenName)
+            ' Load runs once per instance, so a form hidden and shown again keeps this follower list.
+            For Each dm As TwitterUser In Twitter.Followers()
+                ComboBox1.Items.Add(dm.ScreenName)
 
-        Next
+            Next
+        Catch
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation, "Followers")
+        End Try
     End Sub
 
     Private Sub btnRecieveMessage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRecieveMessage.Click
-        Twitter = New TwitterAPI()
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
-        ' Each click appends every message again; txtMessages is never cleared.
-        For Each msg As TwitterDirectMessage In Twitter.DirectMessages()
-            txtMessages.AppendText(msg.Sender.ScreenName & " " & msg.Text & " " & msg.CreatedAt)
+        Try
+            Twitter = New TwitterAPI()
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+            ' Each click shows the whole list afresh, one message a line.
+            txtMessages.Clear()
+            For Each msg As TwitterDirectMessage In Twitter.DirectMessages()
+                txtMessages.AppendText(msg.Sender.ScreenName & " " & msg.Text & " " & msg.CreatedAt & ControlChars.CrLf)
 
-        Next
+            Next
+        Catch
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation, "Show Messages")
+        End Try
     End Sub
 
     Private Sub btnSendMessage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSendMessage.Click
@@ -40,12 +49,13 @@ Public Class Messages
             Twitter = New TwitterAPI()
             Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
             Twitter.SendDirectMessage(TwitterFriends, txtSendMessage.Text)
-        Catch
-            ' Any failure, including sign-in or sending, ends here with the same warning.
-            MsgBox("Friend not detected, please send messages to existing followers ONLY..", MsgBoxStyle.Exclamation, "Warning Message")
-        Finally
-            ' The form is hidden whether or not the message was sent.
+            ' The form is hidden only once the message is sent.
             Me.Hide()
+        Catch ex As NullReferenceException
+            MsgBox("Friend not detected, please send messages to existing followers ONLY..", MsgBoxStyle.Exclamation, "Warning Message")
+        Catch ex As Exception
+            ' A failure of sign-in or sending shows its own error.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Warning Message")
         End Try
     End Sub
 

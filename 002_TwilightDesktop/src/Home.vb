@@ -50,8 +50,9 @@ Public Class Home
             If OpenFileDialog1.ShowDialog = DialogResult.OK Then
                 PicLocation = OpenFileDialog1.FileName
                 PicMessage = txtTwitPic.Text
-                TwitPicUpload(PicLocation, txtTwitPic.Text, Username, UserPassword)
-                MsgBox("Process Completed/Finished", MsgBoxStyle.Information, "TwitPic Upload")
+                If TwitPicUpload(PicLocation, txtTwitPic.Text, Username, UserPassword) <> String.Empty Then
+                    MsgBox("Process Completed/Finished", MsgBoxStyle.Information, "TwitPic Upload")
+                End If
             End If
         End If
         If LoginResult = DialogResult.Cancel Then
@@ -73,12 +74,17 @@ Public Class Home
 
     Private Sub btnShowTweets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowTweets.Click
         'Update Home timeline to see your friends status.
-        Twitter = New TwitterVB2.TwitterAPI
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
-        For Each tweet In Twitter.HomeTimeline()
-            'Updating the textbox
-            txtTweets.AppendText(tweet.User.ScreenName & " " & tweet.Text & "                ")
-        Next
+        Try
+            Twitter = New TwitterVB2.TwitterAPI
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+            txtTweets.Clear()
+            For Each tweet In Twitter.HomeTimeline()
+                'Updating the textbox
+                txtTweets.AppendText(tweet.User.ScreenName & " " & tweet.Text & ControlChars.CrLf & ControlChars.CrLf)
+            Next
+        Catch
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Refresh Tweets")
+        End Try
     End Sub
 
     Private Sub btnFindTweet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindTweet.Click
@@ -237,6 +243,7 @@ Public Class Home
     End Function
 
     Private Sub txtTweets_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles txtTweets.LinkClicked
-        Process.Start(e.LinkText)
+        Dim Link = New UriBuilder(e.LinkText).Uri
+        If Link.Scheme = Uri.UriSchemeHttp Or Link.Scheme = Uri.UriSchemeHttps Then Process.Start(Link.AbsoluteUri)
     End Sub
 End Class

@@ -13,26 +13,35 @@ Public Class Messages
     Private Sub Messages_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Each handler builds and authenticates its own API object, so sending or reading does not
         ' depend on Load having succeeded.
-        Twitter = New TwitterVB2.TwitterAPI
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+        Try
+            Twitter = New TwitterVB2.TwitterAPI
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
 
-        For Each lFriend As TwitterVB2.TwitterUser In Twitter.Followers
+            For Each lFriend As TwitterVB2.TwitterUser In Twitter.Followers
 
-            ComboBox1.Items.Add(lFriend.ScreenName)
-        Next
+                ComboBox1.Items.Add(lFriend.ScreenName)
+            Next
+        Catch
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Followers")
+        End Try
 
     End Sub
 
     Private Sub btnRecieveMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRecieveMessage.Click
-        Twitter = New TwitterVB2.TwitterAPI
-        Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
+        Try
+            Twitter = New TwitterVB2.TwitterAPI
+            Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
 
-        For Each message As TwitterVB2.TwitterDirectMessage In Twitter.DirectMessages
+            ' Cleared first, so each click shows the whole list afresh, one message a line.
+            txtMessages.Clear()
+            For Each message As TwitterVB2.TwitterDirectMessage In Twitter.DirectMessages
 
-            ' Text is appended, never replaced, so each click adds the whole list again.
-            txtMessages.AppendText(message.Sender.ScreenName & " " & message.Text & " " & message.CreatedAt)
+                txtMessages.AppendText(message.Sender.ScreenName & " " & message.Text & " " & message.CreatedAt & ControlChars.CrLf)
 
-        Next
+            Next
+        Catch
+            MsgBox("An error was detected, please try again", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Show Messages")
+        End Try
 
     End Sub
 
@@ -48,16 +57,14 @@ Public Class Messages
 
             Twitter.SendDirectMessage(TwitterFriends, txtSendMessage.Text)
 
-        Catch
-            ' Any exception lands here, including failures of the send itself, and all of them
-            ' show this same warning.
-            MsgBox("Friend not detected, please send messages to existing followers ONLY..", MsgBoxStyle.Exclamation, "Warning Message")
-        Finally
-
-            ' Runs after success and after the warning alike, so the form always hides once Send
-            ' is clicked.
+            ' Reached only once the message is sent, so the form stays open after a warning.
             Me.Hide()
 
+        Catch ex As NullReferenceException
+            MsgBox("Friend not detected, please send messages to existing followers ONLY..", MsgBoxStyle.Exclamation, "Warning Message")
+        Catch ex As Exception
+            ' A failure of sign-in or of the send itself shows its own error.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Warning Message")
         End Try
 
     End Sub

@@ -23,6 +23,7 @@ Public Class Jobs
                                 Run.SignIn(Account)
                                 Run.Click("Home", "btnMessages")
                                 Run.Click("Messages", "btnRecieveMessage")
+                                Run.Click("Messages", "btnRecieveMessage")
                                 Shown = Run.Control("Messages", "txtMessages").Text
                             End Sub)
         Return Shown
@@ -57,11 +58,18 @@ Public Class Jobs
         Post(Program, "bob", First)
         Driver.Run(Program, Sub(Run)
                                 Run.SignIn("alice")
-                                Assert.Contains("bob", Run.Control("Home", "txtTweets").Text)
-                                Assert.Contains(First, Run.Control("Home", "txtTweets").Text)
+                                Dim Tweets = CType(Run.Control("Home", "txtTweets"), RichTextBox)
+                                Dim Opened = Tweets.Text
+                                Assert.Contains("bob", Opened)
+                                Assert.Contains(First, Opened)
+                                Run.Click("Home", "btnShowTweets")
+                                Assert.Equal(1, Split(Tweets.Text, First).Length - 1)
+                                Assert.Equal(Opened.Split(ControlChars.Lf).Length, Tweets.Text.Split(ControlChars.Lf).Length)
+                                ' Mono throws from Process.Start for any link, so a link that is passed on fails here.
+                                Tweets.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tweets, {New LinkClickedEventArgs("file://" & NewPicture(".png"))})
                                 Post(Program, "bob", Second)
                                 Run.Click("Home", "btnShowTweets")
-                                Assert.Contains("bob " & Second, Run.Control("Home", "txtTweets").Text)
+                                Assert.Contains("bob " & Second, Tweets.Text)
                             End Sub)
     End Sub
 
@@ -93,23 +101,37 @@ Public Class Jobs
     End Sub
 
     <Theory, InlineData("WindowsApplication1"), InlineData("TwilightDesktop")>
-    Sub SendADirectMessageToAFollower(ByVal Program As String)
-        Dim Message = Unique("hello")
+    Sub SendDirectMessagesToAFollower(ByVal Program As String)
+        Dim Sent = {Unique("hello"), Unique("again")}
         Driver.Run(Program, Sub(Run)
                                 Run.SignIn("alice")
-                                Run.Click("Home", "btnMessages")
-                                Dim Followers = CType(Run.Control("Messages", "ComboBox1"), ComboBox)
-                                Assert.Equal({"bob", "carol"}, Followers.Items.Cast(Of String)())
-                                Followers.SelectedItem = "bob"
-                                Run.Control("Messages", "txtSendMessage").Text = Message
-                                Assert.Empty(Run.Click("Messages", "btnSendMessage"))
+                                For Each Message In Sent
+                                    Run.Click("Home", "btnMessages")
+                                    Dim Followers = CType(Run.Control("Messages", "ComboBox1"), ComboBox)
+                                    Assert.Equal({"bob", "carol"}, Followers.Items.Cast(Of String)())
+                                    Followers.SelectedItem = "bob"
+                                    Run.Control("Messages", "txtSendMessage").Text = Message
+                                    Assert.Empty(Run.Click("Messages", "btnSendMessage"))
+                                Next
                             End Sub)
-        Assert.Contains("alice " & Message, ShownMessages(Program, "bob"))
+        Dim Lines = ShownMessages(Program, "bob").Split(ControlChars.Lf)
+        For Each Message In Sent
+            Assert.Single(Lines, Function(Line) Line.StartsWith("alice " & Message))
+        Next
     End Sub
 
     <Theory, InlineData("WindowsApplication1"), InlineData("TwilightDesktop")>
-    Sub SendingWithNoFollowerChosenWarnsAndSendsNothing(ByVal Program As String)
+    Sub WarnsOfARefusedSignInAndSendsNothingWithNoFollowerChosen(ByVal Program As String)
         Dim Message = Unique("unsent")
+        Driver.Run(Program, Sub(Run)
+                                Run.SignIn("carol")
+                                CObj(Run.Form("Form1")).tw.OAuth_Token = "revoked"
+                                Run.Form("Home").GetType().GetField("AuthToken", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Run.Form("Home"), "revoked")
+                                Assert.Equal({"Refresh Tweets"}, Run.Click("Home", "btnShowTweets"))
+                                Assert.Equal({"Followers"}, Run.Click("Home", "btnMessages"))
+                                Assert.Equal({"Show Messages"}, Run.Click("Messages", "btnRecieveMessage"))
+                                Assert.True(Run.Form("Messages").Visible)
+                            End Sub)
         Driver.Run(Program, Sub(Run)
                                 Run.SignIn("carol")
                                 Run.Click("Home", "btnMessages")
@@ -145,7 +167,7 @@ Public Class Jobs
     End Sub
 
     <Theory, InlineData("WindowsApplication1"), InlineData("TwilightDesktop")>
-    Sub TwitPicOpensTheLoginDialogOnceAndCancelForgetsTheLogin(ByVal Program As String)
+    Sub TwitPicOpensTheLoginDialogOnceTellsOnlyOfAnUploadAndCancelForgetsTheLogin(ByVal Program As String)
         Dim Login As Action(Of Form) = Sub(Dialog)
                                            Dialog.Controls.Find("UsernameTextBox", True)(0).Text = "alice"
                                            Dialog.Controls.Find("PasswordTextBox", True)(0).Text = "wonderland"
@@ -154,9 +176,16 @@ Public Class Jobs
         Dim Cancel As Action(Of Form) = Sub(Dialog) CType(Dialog.Controls.Find("Cancel", True)(0), Button).PerformClick()
         Driver.Run(Program, Sub(Run)
                                 Run.SignIn("alice")
+                                Dim Home = Run.Form("Home")
+                                Dim Choose = Function(Picture As String) Sub(Dialog As Form)
+                                                                             Dim Files = Home.GetType().GetProperty("OpenFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Home)
+                                                                             CType(GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Files), ComboBox).Text = Picture
+                                                                             CType(GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Files), Button).PerformClick()
+                                                                         End Sub
+                                Assert.Equal({"TwitPic Login", "TwitPic Login", "Open", "TwitPic Upload"}, Run.Click("Home", "btnTwitPic", Nothing, Login, Choose(NewPicture(".png"))))
+                                Assert.Equal({"TwitPic Login", "TwitPic Login", "Open"}, Run.Click("Home", "btnTwitPic", Nothing, Login, Choose(NewPicture(".bmp"))))
                                 Assert.Equal({"TwitPic Login", "TwitPic Login", "Open"}, Run.Click("Home", "btnTwitPic", Nothing, Login))
                                 Assert.Equal({"TwitPic Login", "TwitPic Login"}, Run.Click("Home", "btnTwitPic", Nothing, Cancel))
-                                Dim Home = Run.Form("Home")
                                 Assert.Null(Home.GetType().GetField("Username", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Home))
                                 Assert.Null(Home.GetType().GetField("UserPassword", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Home))
                             End Sub)
