@@ -1,4 +1,4 @@
-Imports TwitterVB
+Imports TwitterVB2
 Imports System.IO
 Imports System.Text
 Imports System.Net
