@@ -20,8 +20,6 @@ Public Class Form1
         End If
 
         If result = True Then
-            Dim firstToken As String = tw.OAuth_Token
-            Dim secondToken As String = tw.OAuth_TokenSecret
             MsgBox("Authernication successful!", vbInformation, "OAuth Status")
 
             Me.Hide()

@@ -21,8 +21,6 @@ Public Class Form1
         End If
 
         If Validated Then
-            Dim oauth_token = tw.OAuth_Token
-            Dim oauth_token_secret = tw.OAuth_TokenSecret
             MsgBox("Authernication successful!", vbInformation, "OAuth Status")
             Me.Hide()
             Home.Show()
