@@ -209,14 +209,12 @@ Public Class Home
         Try
             Dim Contents As Byte() = File.ReadAllBytes(Filename)
 
-            Dim BoundaryGUID As Guid = Guid.NewGuid()
-
-            Dim Boundary As String = BoundaryGUID.ToString()
+            Dim Boundary As String = Guid.NewGuid().ToString()
 
             Dim FileContents As String
 
-            Dim Body_Start As String = [String].[Format]("--{0}", Boundary)
-            Dim Body_End As String = [String].[Format]("--{0}--", Boundary)
+            Dim Body_Start As String = String.Format("--{0}", Boundary)
+            Dim Body_End As String = String.Format("--{0}--", Boundary)
 
             Dim req As HttpWebRequest = HttpWebRequest.Create(ConfigurationManager.AppSettings("TwitPicUploadUrl"))
 
@@ -224,7 +222,7 @@ Public Class Home
 
                 .PreAuthenticate = True
                 .AllowWriteStreamBuffering = True
-                .ContentType = [String].Format("multipart/form-data; boundary={0}", Boundary)
+                .ContentType = String.Format("multipart/form-data; boundary={0}", Boundary)
                 .Method = "POST"
 
 
@@ -244,7 +242,7 @@ Public Class Home
                 Return String.Empty
             End If
 
-            Dim ContentDisposition As String = [String].[Format]("Content-Disposition: file; name=""{0}""; filename=""{1}""", "media", Filename)
+            Dim ContentDisposition As String = String.Format("Content-Disposition: file; name=""{0}""; filename=""{1}""", "media", Filename)
 
             FileContents = System.Text.Encoding.GetEncoding("iso-8859-1").GetString(Contents)
 
@@ -255,27 +253,27 @@ Public Class Home
 
                 .AppendLine(Body_Start)
                 .AppendLine(ContentDisposition)
-                .AppendLine([String].Format("Content-Type: {0}", MediaType))
+                .AppendLine(String.Format("Content-Type: {0}", MediaType))
                 .AppendLine()
                 .AppendLine(FileContents)
 
                 .AppendLine(Body_Start)
-                .AppendLine([String].Format("Content-Disposition: form-data; name=""{0}""", "username"))
+                .AppendLine(String.Format("Content-Disposition: form-data; name=""{0}""", "username"))
                 .AppendLine()
 
                 .AppendLine(Username)
 
                 .AppendLine(Body_Start)
-                .AppendLine([String].Format("Content-Disposition: form-data; name=""{0}""", "password"))
+                .AppendLine(String.Format("Content-Disposition: form-data; name=""{0}""", "password"))
                 .AppendLine()
 
                 .AppendLine(Password)
 
 
-                If Not [String].IsNullOrEmpty(Message) Then
+                If Not String.IsNullOrEmpty(Message) Then
 
                     .AppendLine(Body_Start)
-                    .AppendLine([String].Format("Content-Disposition: form-data; name=""{0}""", "message"))
+                    .AppendLine(String.Format("Content-Disposition: form-data; name=""{0}""", "message"))
                     .AppendLine()
 
                     .AppendLine(Message)
