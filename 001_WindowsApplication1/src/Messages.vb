@@ -17,8 +17,8 @@ Public Class Messages
             Twitter.AuthenticateWith(ConsumerKey, ConsumerSecret, AuthToken, AuthTokenSecret)
 
             ' Load runs once per instance, so a form hidden and shown again keeps this follower list.
-            For Each dm As TwitterUser In Twitter.Followers()
-                ComboBox1.Items.Add(dm.ScreenName)
+            For Each follower As TwitterUser In Twitter.Followers()
+                ComboBox1.Items.Add(follower.ScreenName)
 
             Next
         Catch
